@@ -33,7 +33,7 @@ Public Class frmiserv
 
     Private Sub bttnCheckVersion_Click(sender As Object, e As EventArgs) Handles bttnCheckVersion.Click
         Try
-            My.Computer.Network.DownloadFile("https://www.quaneno.com/demo/patch/iserv/Version.txt", Application.StartupPath + "\Version.txt", "", "", False, 3000, True)
+            My.Computer.Network.DownloadFile(My.Settings.iservPatchServer & "Version.txt", Application.StartupPath + "\Version.txt", "", "", False, 3000, True)
             read_Version()
             bttnCheckVersion.Enabled = False
             bttnDownload.Enabled = True
@@ -89,7 +89,7 @@ Public Class frmiserv
             txtFileList.Text += vbCrLf + vbCrLf + "----------------------------" + vbCrLf + "ดาวน์โหลดไฟล์... "
             For i = 1 To strValue.Length - 1
                 Dim localFile As String = PathInside(versionFolder, strValue(i))
-                My.Computer.Network.DownloadFile("https://www.quaneno.com/demo/patch/iserv/" & NewVersion & "/" & strValue(i), localFile, "", "", False, 3000, True)
+                My.Computer.Network.DownloadFile(My.Settings.iservPatchServer & NewVersion & "/" & strValue(i), localFile, "", "", False, 3000, True)
                 txtFileList.Text += vbCrLf + strValue(i)
                 txtFileList.SelectionStart = txtFileList.Text.Length
                 txtFileList.ScrollToCaret()

@@ -27,7 +27,7 @@ Public Class frmiss
 
     Private Sub bttnCheckVersion_Click(sender As Object, e As EventArgs) Handles bttnCheckVersion.Click
         Try
-            My.Computer.Network.DownloadFile("https://www.patchhost.example/demo/patch/iss/Version.txt", Application.StartupPath & "\Version.txt", "", "", False, 3000, True)
+            My.Computer.Network.DownloadFile(My.Settings.issPatchServer & "Version.txt", Application.StartupPath & "\Version.txt", "", "", False, 3000, True)
             read_Version()
             bttnCheckVersion.Enabled = False
             bttnDownload.Enabled = True
@@ -67,7 +67,7 @@ Public Class frmiss
             txtFileList.Text &= vbCrLf & vbCrLf & "----------------------------" & vbCrLf & "ดาวน์โหลดไฟล์... "
             For a = 1 To strValue.Length - 1
                 Dim localFile As String = CombineInside(versionFolder, strValue(a))
-                My.Computer.Network.DownloadFile("https://www.patchhost.example/demo/patch/iss/" & NewVersion & "/" & strValue(a), localFile, "", "", False, 3000, True)
+                My.Computer.Network.DownloadFile(My.Settings.issPatchServer & NewVersion & "/" & strValue(a), localFile, "", "", False, 3000, True)
                 txtFileList.Text &= vbCrLf & strValue(a)
                 txtFileList.SelectionStart = (txtFileList.Text.Length)
                 txtFileList.ScrollToCaret()

@@ -31,7 +31,7 @@ Public Class frmissod
 
     Private Sub bttnCheckVersion_Click(sender As Object, e As EventArgs) Handles bttnCheckVersion.Click
         Try
-            My.Computer.Network.DownloadFile("https://updates.example/demo/patch/issod/Version.txt", Application.StartupPath + "\" + "Version.txt", "", "", False, 3000, True)
+            My.Computer.Network.DownloadFile(My.Settings.issodPatchServer + "Version.txt", Application.StartupPath + "\" + "Version.txt", "", "", False, 3000, True)
             read_Version()
             bttnCheckVersion.Enabled = False
             bttnDownload.Enabled = True
@@ -80,7 +80,7 @@ Public Class frmissod
             txtFileList.Text += vbNewLine + vbNewLine + "----------------------------" + vbNewLine + "ดาวน์โหลดไฟล์... "
 
             For i = 1 To strValue.Length - 1
-                My.Computer.Network.DownloadFile("https://updates.example/demo/patch/issod/" + NewVersion + "/" + strValue(i), PathInFolder(versionFolder, strValue(i)), "", "", False, 3000, True)
+                My.Computer.Network.DownloadFile(My.Settings.issodPatchServer + NewVersion + "/" + strValue(i), PathInFolder(versionFolder, strValue(i)), "", "", False, 3000, True)
                 txtFileList.Text += vbNewLine + strValue(i)
                 txtFileList.SelectionStart = txtFileList.Text.Length
                 txtFileList.ScrollToCaret()
