@@ -52,7 +52,7 @@ Public Class frmiserv
             filer = New StreamReader(Application.StartupPath + "\Version.txt", Encoding.UTF8)
             While filer.Peek <> -1
                 dt = filer.ReadToEnd
-                strValue = dt.Split(","c)
+                strValue = dt.TrimEnd(ControlChars.Cr, ControlChars.Lf).Split(","c)
                 NewVersion = strValue(0)
             End While
             filer.Close()
@@ -65,7 +65,7 @@ Public Class frmiserv
             bttnCheckVersion.Text = " เวอร์ชั่นล่าสุด " + NewVersion
             bttnUpdate.Text = " อัพเดทเป็นเวอร์ชั่น " + NewVersion
         Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, "แจ้งผลการทำงาน")
+            Throw
         End Try
     End Sub
 

@@ -43,7 +43,7 @@ Public Class frmiss
             Dim m_Reader = New System.IO.StreamReader(Application.StartupPath & "\Version.txt", System.Text.Encoding.UTF8)
             While (m_Reader.Peek <> -1)
                 strLine = m_Reader.ReadToEnd()
-                strValue = strLine.Split(",")
+                strValue = strLine.TrimEnd(ControlChars.Cr, ControlChars.Lf).Split(",")
                 NewVersion = strValue(0)
             End While
             m_Reader.Close()
@@ -55,7 +55,7 @@ Public Class frmiss
             bttnCheckVersion.Text = " เวอร์ชั่นล่าสุด " & NewVersion
             bttnUpdate.Text = " อัพเดทเป็นเวอร์ชั่น " & NewVersion
         Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.Critical, "แจ้งผลการทำงาน")
+            Throw
         End Try
     End Sub
     Private Sub bttnDownload_Click(sender As Object, e As EventArgs) Handles bttnDownload.Click

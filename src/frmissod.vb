@@ -49,7 +49,7 @@ Public Class frmissod
             strReader = New StreamReader(Application.StartupPath + "\" + "Version.txt", System.Text.Encoding.UTF8)
             Do While strReader.Peek <> -1
                 strLine = strReader.ReadToEnd
-                strValue = strLine.Split(","c)
+                strValue = strLine.TrimEnd(ControlChars.Cr, ControlChars.Lf).Split(","c)
                 NewVersion = strValue(0)
             Loop
             strReader.Close()
@@ -64,7 +64,7 @@ Public Class frmissod
             bttnUpdate.Text = " อัพเดทเป็นเวอร์ชั่น " + NewVersion
 
         Catch ex As Exception
-            MsgBox(ex.Message, MsgBoxStyle.Critical, "แจ้งผลการทำงาน")
+            Throw
         End Try
     End Sub
 

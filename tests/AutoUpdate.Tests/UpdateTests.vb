@@ -33,6 +33,8 @@ Public Class UpdateTests
     Public Sub DownloadPutsEachFileInTheVersionFolder(ByVal name As String)
         Using server As New PatchServer(), window As New Window(name)
             server.Publish(name, "2.0", "app.dll", "readme.txt")
+            ' Version.txt ends with a line break, as text files ordinarily do; it is no part of the last name.
+            File.AppendAllText(Path.Combine(server.Folder, name, "Version.txt"), vbCrLf)
             window.Click("bttnCheckVersion")
             window.Click("bttnDownload")
             For Each f In {"app.dll", "readme.txt"}
