@@ -20,7 +20,7 @@ Public Class frmiserv
         End Try
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmiserv_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             'TLS
             System.Net.ServicePointManager.Expect100Continue = True

@@ -15,7 +15,7 @@ Public Class frmiss
         End Try
 
     End Sub
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmiss_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             Net.ServicePointManager.Expect100Continue = True
             Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls Or Net.SecurityProtocolType.Tls11 Or Net.SecurityProtocolType.Tls12

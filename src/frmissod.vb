@@ -17,7 +17,7 @@ Public Class frmissod
         End Try
     End Sub
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub frmissod_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Try
             Net.ServicePointManager.Expect100Continue = True
             Net.ServicePointManager.SecurityProtocol = Net.SecurityProtocolType.Tls Or _
