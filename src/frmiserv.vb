@@ -123,10 +123,10 @@ Public Class frmiserv
                     If i = strValue.Length - 1 Then
                         If File.Exists(pathDestination) Then
                         Else
-                            File.Copy(Path.Combine(pathSource), Path.Combine(pathDestination), True)
+                            File.Copy(pathSource, pathDestination, True)
                         End If
                     Else
-                        File.Copy(Path.Combine(pathSource), Path.Combine(pathDestination), True)
+                        File.Copy(pathSource, pathDestination, True)
 
                     End If
 

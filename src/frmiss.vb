@@ -69,7 +69,7 @@ Public Class frmiss
                 Dim localFile As String = CombineInside(versionFolder, strValue(a))
                 My.Computer.Network.DownloadFile(My.Settings.issPatchServer & NewVersion & "/" & strValue(a), localFile, "", "", False, 3000, True)
                 txtFileList.Text &= vbCrLf & strValue(a)
-                txtFileList.SelectionStart = (txtFileList.Text.Length)
+                txtFileList.SelectionStart = txtFileList.Text.Length
                 txtFileList.ScrollToCaret()
             Next
             bttnDownload.Text = "ดาวน์โหลดเสร็จสมบูรณ์"
@@ -97,7 +97,7 @@ Public Class frmiss
                 target = CombineInside(SaveDirectory, strValue(a))
                 If a = strValue.Length - 1 AndAlso System.IO.File.Exists(target) Then
                 Else
-                    System.IO.File.Copy(System.IO.Path.Combine(source), System.IO.Path.Combine(target), True)
+                    System.IO.File.Copy(source, target, True)
                 End If
             Next
             bttnUpdate.Text = " อัพเดทโปรแกรมเสร็จสมบูรณ์"

@@ -113,7 +113,7 @@ Public Class frmissod
                 Dim newPath As String = PathInFolder(versionFolder, strValue(i))
                 Dim destinationPath As String = PathInFolder(SaveDirectory, strValue(i))
 
-                System.IO.File.Copy(System.IO.Path.Combine(newPath), System.IO.Path.Combine(destinationPath), True)
+                System.IO.File.Copy(newPath, destinationPath, True)
 
             Next
 
