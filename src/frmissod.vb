@@ -31,7 +31,7 @@ Public Class frmissod
 
     Private Sub bttnCheckVersion_Click(sender As Object, e As EventArgs) Handles bttnCheckVersion.Click
         Try
-            My.Computer.Network.DownloadFile(My.Settings.issodPatchServer + "Version.txt", Application.StartupPath + "\" + "Version.txt", "", "", False, 3000, True)
+            My.Computer.Network.DownloadFile(My.Settings.issodPatchServer + "Version.txt", Application.StartupPath + "\Version.txt", "", "", False, 3000, True)
             read_Version()
             bttnCheckVersion.Enabled = False
             bttnDownload.Enabled = True
@@ -46,7 +46,7 @@ Public Class frmissod
         Try
             Dim strLine As String
             Dim strReader As StreamReader
-            strReader = New StreamReader(Application.StartupPath + "\" + "Version.txt", System.Text.Encoding.UTF8)
+            strReader = New StreamReader(Application.StartupPath + "\Version.txt", System.Text.Encoding.UTF8)
             Do While strReader.Peek <> -1
                 strLine = strReader.ReadToEnd
                 strValue = strLine.TrimEnd(ControlChars.Cr, ControlChars.Lf).Split(","c)
@@ -123,7 +123,7 @@ Public Class frmissod
             txtPath.Visible = False
             btnBrowsePath.Visible = False
             IO.Directory.Delete(versionFolder, True)
-            IO.File.Delete(Application.StartupPath & "\" & "Version.txt")
+            IO.File.Delete(Application.StartupPath & "\Version.txt")
 
         Catch ex As Exception
             MsgBox(ex.Message, MsgBoxStyle.Critical, "แจ้งผลการทำงาน")
@@ -140,7 +140,7 @@ Public Class frmissod
     End Function
 
     Private Sub btnBrowsePath_Click(sender As Object, e As EventArgs) Handles btnBrowsePath.Click
-        Dim FileExe As String = "\" & "lanveRixSaleStore.exe"
+        Dim FileExe As String = "\lanveRixSaleStore.exe"
         Dim strSelectedFolder As String
 
         If bttnUpdate.Enabled = False Then
