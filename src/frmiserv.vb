@@ -48,11 +48,11 @@ Public Class frmiserv
         Try
             'Read Version
             Dim filer As StreamReader
-            Dim dt As String
+            Dim strLine As String
             filer = New StreamReader(Application.StartupPath + "\Version.txt", Encoding.UTF8)
             While filer.Peek <> -1
-                dt = filer.ReadToEnd
-                strValue = dt.TrimEnd(ControlChars.Cr, ControlChars.Lf).Split(","c)
+                strLine = filer.ReadToEnd
+                strValue = strLine.TrimEnd(ControlChars.Cr, ControlChars.Lf).Split(","c)
                 NewVersion = strValue(0)
             End While
             filer.Close()
